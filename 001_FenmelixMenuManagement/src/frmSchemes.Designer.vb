@@ -24,7 +24,7 @@ Partial Class frmSchemes
     Friend WithEvents btnCancel As System.Windows.Forms.Button
     Friend WithEvents lstCommands As System.Windows.Forms.CheckedListBox
     Friend WithEvents lstCategories As System.Windows.Forms.ListBox
-    Friend WithEvents cboSchemes As Act.Controls.ComboWLine
+    Friend WithEvents cboSchemes As ComboWLine
     Friend WithEvents btnSave As System.Windows.Forms.Button
     Friend WithEvents cboSchemesSorted As System.Windows.Forms.ComboBox
     Friend WithEvents btnDelete As System.Windows.Forms.Button
@@ -51,7 +51,7 @@ Partial Class frmSchemes
         Me.btnSave = New System.Windows.Forms.Button
         Me.Label1 = New System.Windows.Forms.Label
         Me.txtName = New System.Windows.Forms.TextBox
-        Me.cboSchemes = New Act.Controls.ComboWLine
+        Me.cboSchemes = New ComboWLine
         Me.btnOK = New System.Windows.Forms.Button
         Me.btnCancel = New System.Windows.Forms.Button
         Me.cboSchemesSorted = New System.Windows.Forms.ComboBox

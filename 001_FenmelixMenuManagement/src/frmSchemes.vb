@@ -208,44 +208,44 @@ Public Class frmSchemes
         ' The "Companies" menu is built from items in the "Groups" category whose Name contains
         ' "/company". Only when none exist does it fall back to items in the "Companies" category.
         If Category = "Companies" Then
-            For iItemIdx = 0 To ACTAPP1.MenuToolbarManager.Items.Count - 1
-                If ACTAPP1.MenuToolbarManager.Items(iItemIdx).Category = "Groups" Then
-                    itmMenuItem = New clsMenuItem(ACTAPP1.MenuToolbarManager.Items(iItemIdx))
-                    If ACTAPP1.MenuToolbarManager.Items(iItemIdx).Name.IndexOf("/company") > -1 Then
+            For iItemIdx = 0 To ACTAPP.MenuToolbarManager.Items.Count - 1
+                If ACTAPP.MenuToolbarManager.Items(iItemIdx).Category = "Groups" Then
+                    itmMenuItem = New clsMenuItem(ACTAPP.MenuToolbarManager.Items(iItemIdx))
+                    If ACTAPP.MenuToolbarManager.Items(iItemIdx).Name.IndexOf("/company") > -1 Then
                         ' An item is checked, meaning visible, when its "|Name|" token is absent
                         ' from sItemsToUncheck.
                         lstCommands.Items.Add(itmMenuItem, _
-                            InStr(sItemsToUncheck, "|" & ACTAPP1.MenuToolbarManager.Items(iItemIdx).Name & "|") = 0)
+                            InStr(sItemsToUncheck, "|" & ACTAPP.MenuToolbarManager.Items(iItemIdx).Name & "|") = 0)
                     End If
                 End If
             Next
             If lstCommands.Items.Count = 0 Then
-                For iItemIdx = 0 To ACTAPP1.MenuToolbarManager.Items.Count - 1
-                    If ACTAPP1.MenuToolbarManager.Items(iItemIdx).Category = Category Then
-                        itmMenuItem = New clsMenuItem(ACTAPP1.MenuToolbarManager.Items(iItemIdx))
+                For iItemIdx = 0 To ACTAPP.MenuToolbarManager.Items.Count - 1
+                    If ACTAPP.MenuToolbarManager.Items(iItemIdx).Category = Category Then
+                        itmMenuItem = New clsMenuItem(ACTAPP.MenuToolbarManager.Items(iItemIdx))
                         lstCommands.Items.Add(itmMenuItem, _
-                            InStr(sItemsToUncheck, "|" & ACTAPP1.MenuToolbarManager.Items(iItemIdx).Name & "|") = 0)
+                            InStr(sItemsToUncheck, "|" & ACTAPP.MenuToolbarManager.Items(iItemIdx).Name & "|") = 0)
                     End If
                 Next
             End If
         ElseIf Category = "Groups" Then
-            For iItemIdx = 0 To ACTAPP1.MenuToolbarManager.Items.Count - 1
-                If ACTAPP1.MenuToolbarManager.Items(iItemIdx).Category = Category Then
-                    itmMenuItem = New clsMenuItem(ACTAPP1.MenuToolbarManager.Items(iItemIdx))
-                    If ACTAPP1.MenuToolbarManager.Items(iItemIdx).Name.IndexOf("/company") = -1 Then
+            For iItemIdx = 0 To ACTAPP.MenuToolbarManager.Items.Count - 1
+                If ACTAPP.MenuToolbarManager.Items(iItemIdx).Category = Category Then
+                    itmMenuItem = New clsMenuItem(ACTAPP.MenuToolbarManager.Items(iItemIdx))
+                    If ACTAPP.MenuToolbarManager.Items(iItemIdx).Name.IndexOf("/company") = -1 Then
                         'Do not add item to list (used to omit "Company Groups Only" footer
                         'when in Groups & displaying commands for Companies)
                         lstCommands.Items.Add(itmMenuItem, _
-                            InStr(sItemsToUncheck, "|" & ACTAPP1.MenuToolbarManager.Items(iItemIdx).Name & "|") = 0)
+                            InStr(sItemsToUncheck, "|" & ACTAPP.MenuToolbarManager.Items(iItemIdx).Name & "|") = 0)
                     End If
                 End If
             Next
         Else
-            For iItemIdx = 0 To ACTAPP1.MenuToolbarManager.Items.Count - 1
-                If ACTAPP1.MenuToolbarManager.Items(iItemIdx).Category = Category Then
-                    itmMenuItem = New clsMenuItem(ACTAPP1.MenuToolbarManager.Items(iItemIdx))
+            For iItemIdx = 0 To ACTAPP.MenuToolbarManager.Items.Count - 1
+                If ACTAPP.MenuToolbarManager.Items(iItemIdx).Category = Category Then
+                    itmMenuItem = New clsMenuItem(ACTAPP.MenuToolbarManager.Items(iItemIdx))
                     lstCommands.Items.Add(itmMenuItem, _
-                        InStr(sItemsToUncheck, "|" & ACTAPP1.MenuToolbarManager.Items(iItemIdx).Name & "|") = 0)
+                        InStr(sItemsToUncheck, "|" & ACTAPP.MenuToolbarManager.Items(iItemIdx).Name & "|") = 0)
                 End If
             Next
         End If
