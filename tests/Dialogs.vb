@@ -27,14 +27,21 @@ Public Class Dialogs
     End Function
 
     Public Sub Run(ByVal Action As Action)
-        Dim Known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim Before As Form() = Application.OpenForms.Cast(Of Form).ToArray
+        Dim Known As New HashSet(Of Form)(Before)
         Dim Ticks As Integer
         Using Timer As New Timer With {.Interval = 100}
             AddHandler Timer.Tick, Sub()
                                        Ticks += 1
+                                       If Ticks > 600 Then
+                                           For Each f As Form In Application.OpenForms.Cast(Of Form).Except(Before).ToArray
+                                               Unexpected.Add("left open: " & f.Text)
+                                               f.Close()
+                                           Next
+                                       End If
                                        For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
                                            If Not f.Visible OrElse Not Known.Add(f) Then Continue For
-                                           If Steps.Count = 0 OrElse Ticks > 300 Then
+                                           If Steps.Count = 0 Then
                                                Unexpected.Add(f.Text)
                                                f.BeginInvoke(New Action(AddressOf f.Close))
                                            Else

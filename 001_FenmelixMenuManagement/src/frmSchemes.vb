@@ -637,8 +637,8 @@ Public Class frmSchemes
             txtName.Focus()
             Exit Sub
         Else
+            SaveChanges(txtName.Text)
             sCurrentScheme = txtName.Text
-            SaveChanges(sCurrentScheme)
             btnSave.Enabled = False
             btnDelete.Enabled = True
         End If
