@@ -11,4 +11,9 @@ Public Class clsMenuItem
             Return Item.Text.Replace("&", "")
         End Get
     End Property
+
+    ''' <summary>The text that frmSchemes' sorted list sorts by.</summary>
+    Public Overrides Function ToString() As String
+        Return NameWoutAmpersand
+    End Function
 End Class

@@ -20,4 +20,9 @@ Public Class clsRightClickMenuItem
             Return Category & ":" & Text
         End Get
     End Property
+
+    ''' <summary>The text that frmSchemes' sorted list sorts by.</summary>
+    Public Overrides Function ToString() As String
+        Return Text
+    End Function
 End Class
