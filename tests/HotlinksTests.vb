@@ -7,6 +7,7 @@ Imports DevComponents.DotNetBar
 Public Class HotlinksTests
     Implements IDisposable
 
+    Private ReadOnly OldInsP As Object = Registry.CurrentUser.CreateSubKey("Software\ACT").GetValue("InsP")
     Private ReadOnly sPlugins As String = Path.Combine(Application.StartupPath, "Plugins")
     Private ReadOnly App As New ActApplication
     Private ReadOnly Plugin As New Hotlinks.Plugin
@@ -20,7 +21,7 @@ Public Class HotlinksTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         App.Close()
-        Registry.CurrentUser.CreateSubKey("Software\ACT").DeleteValue("InsP", False)
+        If OldInsP Is Nothing Then Registry.CurrentUser.CreateSubKey("Software\ACT").DeleteValue("InsP", False) Else Registry.CurrentUser.CreateSubKey("Software\ACT").SetValue("InsP", OldInsP)
         If Directory.Exists(sPlugins) Then Directory.Delete(sPlugins, True)
     End Sub
 

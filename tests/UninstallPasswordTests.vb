@@ -6,6 +6,7 @@ Imports Install_Uninstall_Password
 Public Class UninstallPasswordTests
     Implements IDisposable
 
+    Private ReadOnly OldInsP As Object = Registry.CurrentUser.CreateSubKey("Software\ACT").GetValue("InsP")
     Private ReadOnly sWinDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "windir" & Guid.NewGuid.ToString("N"))).FullName
 
     Public Sub New()
@@ -14,7 +15,7 @@ Public Class UninstallPasswordTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Registry.CurrentUser.CreateSubKey("Software\ACT").DeleteValue("InsP", False)
+        If OldInsP Is Nothing Then Registry.CurrentUser.CreateSubKey("Software\ACT").DeleteValue("InsP", False) Else Registry.CurrentUser.CreateSubKey("Software\ACT").SetValue("InsP", OldInsP)
         Registry.CurrentUser.DeleteSubKeyTree("Software\ACT\InsC", False)
         Directory.Delete(sWinDir, True)
     End Sub

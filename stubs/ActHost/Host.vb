@@ -108,6 +108,7 @@ Namespace Act.UI
                 c.Dispose()
             Next
             Dim View As New FlowLayoutPanel With {.Name = ViewName, .Dock = DockStyle.Fill, .AutoScroll = True}
+            View.Controls.Add(New Label With {.Text = ViewName, .AutoSize = True})
             ViewHost.Controls.Add(View)
             Build(View)
             CurrentViewName = ViewName
