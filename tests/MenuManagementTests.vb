@@ -7,10 +7,7 @@ Public Class MenuManagementTests
 
     ''' <summary>In frmSchemes (opened from frmMain), creates a scheme that unchecks those commands, saves it and closes both with OK.</summary>
     Private Shared Function CreateScheme(ByVal Script As Dialogs, ByVal sName As String, ByVal sCategory As String, ByVal sCommand As String, ByVal sRightClickCategory As String, ByVal sRightClickCommand As String) As Dialogs
-        Return Script.Window(Sub(f)
-                                 ClickMenu(f, 0, 0)
-                                 Click(f, "btnOK")
-                             End Sub).Window(Sub(f)
+        Return Script.Window(MenuThen(0, 0, "btnOK")).Window(Sub(f)
                                                  Dim cboSchemes As ComboBox = Dialogs.Find(Of ComboBox)(f, "cboSchemes")
                                                  cboSchemes.SelectedIndex = cboSchemes.Items.Count - 1
                                                  SetCheck(f, "lstCategories", sCategory, "lstCommands", sCommand, False)
@@ -19,6 +16,14 @@ Public Class MenuManagementTests
                                                  Click(f, "btnSave")
                                                  Click(f, "btnOK")
                                              End Sub)
+    End Function
+
+    ''' <summary>On frmMain: clicks that command of its menu bar, then that button.</summary>
+    Private Shared Function MenuThen(ByVal iMenu As Integer, ByVal iItem As Integer, ByVal sButton As String) As Action(Of Form)
+        Return Sub(f)
+                   ClickMenu(f, iMenu, iItem)
+                   Click(f, sButton)
+               End Sub
     End Function
 
     Private Shared Sub SetCheck(ByVal f As Form, ByVal sCategories As String, ByVal sCategory As String, ByVal sCommands As String, ByVal sCommand As String, ByVal bChecked As Boolean)
@@ -49,10 +54,7 @@ Public Class MenuManagementTests
         Dim App As ActApplication = StartHost()
         OpenMain(App, CreateScheme(New Dialogs, "Sales", "Contacts", "Insert Note", "Contacts Notes", "Select Users"))
         Dim sMenu As String() = Nothing, sRightClick As String() = Nothing
-        OpenMain(App, New Dialogs().Window(Sub(f)
-                                               ClickMenu(f, 0, 0)
-                                               Click(f, "btnCancel")
-                                           End Sub).Window(Sub(f)
+        OpenMain(App, New Dialogs().Window(MenuThen(0, 0, "btnCancel")).Window(Sub(f)
                                                                Dialogs.Find(Of ComboBox)(f, "cboSchemes").SelectedItem = "Sales"
                                                                sMenu = Unchecked(f, "lstCategories", "Contacts", "lstCommands")
                                                                sRightClick = Unchecked(f, "lstRightClickCategories", "Contacts Notes", "lstRightClickCommands")
@@ -85,10 +87,7 @@ Public Class MenuManagementTests
     Public Sub ChangedPasswordIsKept()
         Dim App As ActApplication = StartHost()
         Dim Script As New Dialogs
-        OpenMain(App, Script.Window(Sub(f)
-                                        ClickMenu(f, 0, 1)
-                                        Click(f, "btnCancel")
-                                    End Sub).Window(Sub(f) ChangePassword(f, "Password", "Secret", "Secret")))
+        OpenMain(App, Script.Window(MenuThen(0, 1, "btnCancel")).Window(Sub(f) ChangePassword(f, "Password", "Secret", "Secret")))
         OpenMain(App, Script.Window(Sub(f)
                                         ClickMenu(f, 0, 1)
                                         ClickMenu(f, 0, 1)
@@ -114,10 +113,7 @@ Public Class MenuManagementTests
     Public Sub WrongRegistrationCodeIsRefused()
         Dim App As ActApplication = StartHost()
         Dim Script As New Dialogs
-        OpenMain(App, Script.Window(Sub(f)
-                                        ClickMenu(f, 1, 2)
-                                        Click(f, "btnCancel")
-                                    End Sub).Window(Sub(f)
+        OpenMain(App, Script.Window(MenuThen(1, 2, "btnCancel")).Window(Sub(f)
                                                         Dialogs.Find(Of TextBox)(f, "txtUsername").Text = "Chris Allen"
                                                         Dialogs.Find(Of TextBox)(f, "txtCode").Text = "123456789012"
                                                         Click(f, "btnOK")
@@ -128,10 +124,7 @@ Public Class MenuManagementTests
     <Fact>
     Public Sub MissingManualIsReported()
         Dim Script As New Dialogs
-        OpenMain(StartHost(), Script.Window(Sub(f)
-                                                ClickMenu(f, 1, 0)
-                                                Click(f, "btnCancel")
-                                            End Sub).Message)
+        OpenMain(StartHost(), Script.Window(MenuThen(1, 0, "btnCancel")).Message)
         Assert.Equal({"Unable to locate the User's manual or Adobe Reader is not installed on this machine."}, Script.Messages)
     End Sub
 
@@ -140,10 +133,7 @@ Public Class MenuManagementTests
         Dim App As ActApplication = StartHost()
         OpenMain(App, CreateScheme(New Dialogs, "Old", "File", "Close", "Calendar", "Print Calendar"))
         Dim sAfterDelete As List(Of String) = Nothing, sAfterRename As String() = Nothing
-        OpenMain(App, New Dialogs().Window(Sub(f)
-                                               ClickMenu(f, 0, 0)
-                                               Click(f, "btnOK")
-                                           End Sub).Window(Sub(f)
+        OpenMain(App, New Dialogs().Window(MenuThen(0, 0, "btnOK")).Window(Sub(f)
                                                                Dialogs.Find(Of ComboBox)(f, "cboSchemes").SelectedItem = "Old"
                                                                Dim txtName As TextBox = Dialogs.Find(Of TextBox)(f, "txtName")
                                                                txtName.Text = "New"

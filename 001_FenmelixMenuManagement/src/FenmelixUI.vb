@@ -46,12 +46,6 @@ Namespace Global.Fenmelix.UI
             MyBase.New(App.Controls.Find(ViewName, True).FirstOrDefault)
             Me.App = App
         End Sub
-
-        Public ReadOnly Property TopViewBar As clsTopViewBar
-            Get
-                Return Part(Of clsTopViewBar)()
-            End Get
-        End Property
     End Class
 
     Public Class clsTopViewBar
@@ -91,6 +85,11 @@ Namespace Global.Fenmelix.UI
         Public Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.IContactDetailView")
         End Sub
+        Public ReadOnly Property TopViewBar As clsTopViewBar
+            Get
+                Return Part(Of clsTopViewBar)()
+            End Get
+        End Property
         Public ReadOnly Property TopPanel As clsContactTopPanel
             Get
                 Return Part(Of clsContactTopPanel)()
@@ -618,6 +617,11 @@ Namespace Global.Fenmelix.UI
         Public Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.ICalendarView")
         End Sub
+        Public ReadOnly Property TopViewBar As clsTopViewBar
+            Get
+                Return Part(Of clsTopViewBar)()
+            End Get
+        End Property
         Public ReadOnly Property OptionBar As clsCalendarOptionBar
             Get
                 Return Part(Of clsCalendarOptionBar)()
@@ -643,6 +647,11 @@ Namespace Global.Fenmelix.UI
         Public Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.ITaskListView")
         End Sub
+        Public ReadOnly Property TopViewBar As clsTopViewBar
+            Get
+                Return Part(Of clsTopViewBar)()
+            End Get
+        End Property
         Public ReadOnly Property OptionBar As clsTaskListOptionBar
             Get
                 Return Part(Of clsTaskListOptionBar)()
@@ -662,6 +671,11 @@ Namespace Global.Fenmelix.UI
         Public Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.IOpportunityListView")
         End Sub
+        Public ReadOnly Property TopViewBar As clsTopViewBar
+            Get
+                Return Part(Of clsTopViewBar)()
+            End Get
+        End Property
         Public ReadOnly Property FilterBar As clsOpportunityFilterBar
             Get
                 Return Part(Of clsOpportunityFilterBar)()
@@ -675,10 +689,15 @@ Namespace Global.Fenmelix.UI
     End Class
 
     Public Class clsOpportunityFilterBar
-        Inherits clsCalendarOptionBar
+        Inherits clsPart
         Public Sub New(ByVal Host As Control)
             MyBase.New(Host)
         End Sub
+        Public ReadOnly Property SelectUsersButton As Control
+            Get
+                Return Child()
+            End Get
+        End Property
         Public ReadOnly Property ResetButton As Control
             Get
                 Return Child()
