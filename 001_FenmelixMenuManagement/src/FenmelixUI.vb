@@ -48,6 +48,19 @@ Namespace Global.Fenmelix.UI
         End Sub
     End Class
 
+    ''' <summary>A view with a top view bar: the contact detail view, the calendar, the task list and the opportunity list.</summary>
+    Public Class clsTopViewBarView
+        Inherits clsView
+        Public Sub New(ByVal App As ActApplication, ByVal ViewName As String)
+            MyBase.New(App, ViewName)
+        End Sub
+        Public ReadOnly Property TopViewBar As clsTopViewBar
+            Get
+                Return Part(Of clsTopViewBar)()
+            End Get
+        End Property
+    End Class
+
     Public Class clsTopViewBar
         Inherits clsPart
         Public Sub New(ByVal Host As Control)
@@ -81,15 +94,10 @@ Namespace Global.Fenmelix.UI
 #Region "Contact detail view"
 
     Public Class clsContactView
-        Inherits clsView
+        Inherits clsTopViewBarView
         Public Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.IContactDetailView")
         End Sub
-        Public ReadOnly Property TopViewBar As clsTopViewBar
-            Get
-                Return Part(Of clsTopViewBar)()
-            End Get
-        End Property
         Public ReadOnly Property TopPanel As clsContactTopPanel
             Get
                 Return Part(Of clsContactTopPanel)()
@@ -613,15 +621,10 @@ Namespace Global.Fenmelix.UI
     End Class
 
     Public Class clsCalendarView
-        Inherits clsView
+        Inherits clsTopViewBarView
         Public Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.ICalendarView")
         End Sub
-        Public ReadOnly Property TopViewBar As clsTopViewBar
-            Get
-                Return Part(Of clsTopViewBar)()
-            End Get
-        End Property
         Public ReadOnly Property OptionBar As clsCalendarOptionBar
             Get
                 Return Part(Of clsCalendarOptionBar)()
@@ -643,15 +646,10 @@ Namespace Global.Fenmelix.UI
     End Class
 
     Public Class clsTaskListView
-        Inherits clsView
+        Inherits clsTopViewBarView
         Public Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.ITaskListView")
         End Sub
-        Public ReadOnly Property TopViewBar As clsTopViewBar
-            Get
-                Return Part(Of clsTopViewBar)()
-            End Get
-        End Property
         Public ReadOnly Property OptionBar As clsTaskListOptionBar
             Get
                 Return Part(Of clsTaskListOptionBar)()
@@ -667,15 +665,10 @@ Namespace Global.Fenmelix.UI
     End Class
 
     Public Class clsOpportunityView
-        Inherits clsView
+        Inherits clsTopViewBarView
         Public Sub New(ByVal App As ActApplication)
             MyBase.New(App, "Act.UI.IOpportunityListView")
         End Sub
-        Public ReadOnly Property TopViewBar As clsTopViewBar
-            Get
-                Return Part(Of clsTopViewBar)()
-            End Get
-        End Property
         Public ReadOnly Property FilterBar As clsOpportunityFilterBar
             Get
                 Return Part(Of clsOpportunityFilterBar)()
