@@ -47,8 +47,9 @@ Public Class Plugin
                 CheckIfOtherItems(Item, GetCurrentView())
             End If
         Next
-        For Each sFullName As String In Parts(Parts.Length - 1).Split("|"c)
-            If Parts.Length > 1 AndAlso sFullName <> "" Then DisableRMI(New clsRightClickMenuItem(sFullName), GetCurrentView())
+        If Parts.Length < 2 Then Exit Sub
+        For Each sFullName As String In Parts(1).Split("|"c)
+            If sFullName <> "" Then DisableRMI(New clsRightClickMenuItem(sFullName), GetCurrentView())
         Next
     End Sub
 End Class
