@@ -126,7 +126,8 @@ Namespace Act.UI
                         Part = Found(0)
                     Else
                         If f(2) = "bar" Then
-                            Part = New Bar With {.Dock = If(Place.Name = "barTopDockSite", DockStyle.Top, DockStyle.Fill), .LayoutStyle = If(Place.Name = "barTopDockSite", ToolStripLayoutStyle.HorizontalStackWithOverflow, ToolStripLayoutStyle.VerticalStackWithOverflow)}
+                            Dim OnTop As Boolean = TypeOf Place Is DockSite
+                            Part = New Bar With {.Dock = If(OnTop, DockStyle.Top, DockStyle.Fill), .LayoutStyle = If(OnTop, ToolStripLayoutStyle.HorizontalStackWithOverflow, ToolStripLayoutStyle.VerticalStackWithOverflow)}
                         Else
                             Part = New FlowLayoutPanel With {.AutoSize = True, .BorderStyle = BorderStyle.FixedSingle}
                             Part.Controls.Add(New Label With {.Text = f(1), .AutoSize = True})
@@ -146,23 +147,33 @@ Namespace Act.UI
                         AddHandler Item.Click, Sub(s, e) ShowView(CType(s, BaseItem).Name)
                         CType(Part, Bar).Items.Add(Item)
                     Case "option"
-                        Dim Found() As Control = Part.Controls.Find("OptionsButton", False)
-                        Dim Options As ButtonX = If(Found.Length > 0, Found(0), New ButtonX With {.Name = "OptionsButton", .Text = "Options", .AutoSize = True})
-                        Part.Controls.Add(Options)
+                        Dim Options As ButtonX = Part.Controls.Find("OptionsButton", False).FirstOrDefault
+                        If Options Is Nothing Then
+                            Options = New ButtonX With {.Name = "OptionsButton", .Text = "Options", .AutoSize = True}
+                            Part.Controls.Add(Options)
+                        End If
                         Options.SubItems.Add(New BaseItem(f(3), f(4)))
-                    Case "button", "textbox", "checkbox", "combo"
-                        Dim c As Control = If(f(2) = "button", New Button, If(f(2) = "textbox", New TextBox, If(f(2) = "checkbox", CType(New CheckBox, Control), New ComboBox)))
-                        c.Name = f(3)
-                        c.Text = f(4)
-                        If f(2) <> "textbox" Then c.AutoSize = True
-                        If Not TypeOf Part Is FlowLayoutPanel Then c.Dock = DockStyle.Bottom
-                        Part.Controls.Add(c)
+                    Case "button"
+                        AddControl(Part, New Button With {.AutoSize = True}, f)
+                    Case "textbox"
+                        AddControl(Part, New TextBox, f)
+                    Case "checkbox"
+                        AddControl(Part, New CheckBox With {.AutoSize = True}, f)
+                    Case "combo"
+                        AddControl(Part, New ComboBox With {.AutoSize = True}, f)
                     Case "field"
                         Part.Controls.Add(New Label With {.Text = f(4), .AutoSize = True})
                         Part.Controls.Add(New TextBox With {.Name = f(3)})
                         Part.Controls.Add(New Button With {.Text = "...", .Width = 24})
                 End Select
             Next
+        End Sub
+
+        Private Shared Sub AddControl(ByVal Part As Control, ByVal c As Control, ByVal f() As String)
+            c.Name = f(3)
+            c.Text = f(4)
+            If Not TypeOf Part Is FlowLayoutPanel Then c.Dock = DockStyle.Bottom
+            Part.Controls.Add(c)
         End Sub
 
         Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
