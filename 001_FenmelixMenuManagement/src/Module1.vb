@@ -46,14 +46,16 @@ Module Module1
         If Blocks.Length > 0 Then sPassword = Blocks(0)
         If Blocks.Length > 1 Then
             For Each sRecord As String In Split(Blocks(1), Chr(1))
-                UsersData(Split(sRecord, "|", 2)(0)) = Split(sRecord, "|", 2)(1)
+                Dim Field() As String = Split(sRecord, "|", 2)
+                UsersData(Field(0)) = Field(1)
             Next
         End If
         Blocks = ReadBlocks(sSchemesFile)
         Schemes.Clear()
         If Blocks.Length > 1 Then
             For Each sRecord As String In Split(Blocks(1), ChrW(1))
-                Schemes(Split(sRecord, "|", 2)(0)) = FormatUncheck(Split(sRecord, "|", 2)(1))
+                Dim Field() As String = Split(sRecord, "|", 2)
+                Schemes(Field(0)) = FormatUncheck(Field(1))
             Next
         End If
     End Sub
