@@ -30,12 +30,15 @@ Public Class UninstallPasswordTests
         Dialogs.Find(Of Button)(f, "Button1").PerformClick()
     End Sub
 
-    <Fact>
-    Public Sub RightPasswordStartsTheUninstaller()
+    <Theory>
+    <InlineData("secret1")>
+    <InlineData("pässwort")>
+    Public Sub RightPasswordStartsTheUninstaller(ByVal sPassword As String)
+        Registry.CurrentUser.CreateSubKey("Software\ACT").SetValue("InsP", Crypto.EncryptString(sPassword))
         Dim sUninstaller As String = Directory.GetFiles(Path.Combine(FindRepo(), "002_InstallUninstallPassword", "src", "bin"), "unins000.exe", SearchOption.AllDirectories)(0)
         Directory.CreateDirectory(Path.Combine(sWinDir, "tmp_01_03"))
         File.Copy(sUninstaller, Path.Combine(sWinDir, "tmp_01_03", "unins000.exe"))
-        StartProgram(New Dialogs().Window(Sub(f) TypeAndOK(f, "secret1")))
+        StartProgram(New Dialogs().Window(Sub(f) TypeAndOK(f, sPassword)))
         Dim sLog As String = Path.Combine(sWinDir, "tmp_01_03", "unins000.log")
         For i As Integer = 1 To 100
             If File.Exists(sLog) Then Exit For
@@ -97,6 +100,27 @@ Public Class UninstallPasswordTests
         Assert.Equal("secret1", Crypto.DecryptString("ccDjbVjLVXEA"))
         Assert.Equal("", Crypto.DecryptString(Crypto.EncryptString("")))
     End Sub
+
+    <Fact>
+    Public Sub FilesAreEncryptedAndDecryptedOverLongerFiles()
+        Dim c As New Crypto
+        Assert.Equal("secret1", RoundTripOverLongerFiles(AddressOf c.EncryptFile, AddressOf c.DecryptFile))
+    End Sub
+
+    ''' <summary>Encrypts a file and decrypts it again, each time over a longer file; gives the text decrypted.</summary>
+    Public Shared Function RoundTripOverLongerFiles(ByVal Encrypt As Action(Of String, String), ByVal Decrypt As Action(Of String, String)) As String
+        Dim sFiles As String() = {"plain", "encrypted", "decrypted"}.Select(Function(s) Path.Combine(Path.GetTempPath, s & Guid.NewGuid.ToString("N"))).ToArray
+        File.WriteAllText(sFiles(0), "secret1")
+        File.WriteAllText(sFiles(1), New String("x"c, 100))
+        File.WriteAllText(sFiles(2), New String("x"c, 100))
+        Try
+            Encrypt(sFiles(0), sFiles(1))
+            Decrypt(sFiles(1), sFiles(2))
+            Return File.ReadAllText(sFiles(2))
+        Finally
+            Array.ForEach(sFiles, AddressOf File.Delete)
+        End Try
+    End Function
 
     Public Shared Function FindRepo() As String
         Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory

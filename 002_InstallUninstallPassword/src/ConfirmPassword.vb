@@ -13,8 +13,10 @@ Public Class ConfirmPassword
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
 
+        Key.Close()
         Key = Registry.CurrentUser.CreateSubKey("Software\ACT\InsC")
         Key.SetValue("InsC", "0")
+        Key.Close()
         Me.Close()
     End Sub
 

@@ -26,9 +26,9 @@ Public Class Crypto
         Dim plainFileReader As New BinaryReader(File.OpenRead(PlainFilePath))
 
         'Use FileStream object to write to the specified file
-        '(creates the file also)
+        '(creates the file also, or empties it)
         Dim fileStreamWriter As FileStream = _
-                File.OpenWrite(EncryptedFilePath)
+                File.Create(EncryptedFilePath)
 
         'Use CryptoStream on top of file stream to encrypt
         Dim encryptStream As New CryptoStream(fileStreamWriter, _
@@ -41,7 +41,7 @@ Public Class Crypto
                 Dim b As Byte = plainFileReader.ReadByte()
                 encryptStream.WriteByte(b)
             Loop
-        Catch
+        Catch ex As EndOfStreamException
             'Catch and absorb EndOfStreamException when 
             'ReadByte reaches the end of the file
             encryptStream.FlushFinalBlock()
@@ -71,7 +71,7 @@ Public Class Crypto
 
         'Write the bytes to our decrypted file
         Dim decryptWriter As New BinaryWriter( _
-                         File.OpenWrite(DecryptedFilePath))
+                         File.Create(DecryptedFilePath))
 
         Try
             Do
@@ -80,7 +80,7 @@ Public Class Crypto
                 Dim b As Byte = encryptReader.ReadByte()
                 decryptWriter.Write(b)
             Loop
-        Catch
+        Catch ex As EndOfStreamException
             'Catch and absorb EndOfStreamException when 
             'ReadByte reaches the end of the file
             decryptWriter.Flush()
@@ -170,13 +170,9 @@ Public Class Crypto
                 ReDim Buffer(numBytes - 1)
                 ms.Read(Buffer, 0, numBytes)
 
-                'Convert bytes into Characters to repopulate 
-                'original string
-                Dim I As Integer
-
-                For I = 0 To numBytes - 1
-                    DecryptedString += Chr(Buffer(I))
-                Next
+                'Convert the UTF-8 bytes that EncryptString wrote
+                'back into the original string
+                DecryptedString = System.Text.Encoding.UTF8.GetString(Buffer, 0, numBytes)
             Finally
                 DecryptReader.Close()
             End Try

@@ -6,6 +6,7 @@ Module Module1
     Sub Main()
         Key = Registry.CurrentUser.CreateSubKey("Software\ACT")
         oldPassword = Crypto.DecryptString(CStr(Key.GetValue("InsP", "")))
+        Key.Close()
         Dim Uninstall As New ConfirmPassword
         Uninstall.ShowDialog()
     End Sub
