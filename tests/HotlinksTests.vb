@@ -56,4 +56,10 @@ Public Class HotlinksTests
         Dim Toolbar As Bar = App.Controls.Find("Contact Detail Toolbar", True)(0)
         Assert.Equal({True, True, True, True, True, True, False}, Toolbar.Items.Select(Function(i) i.Visible))
     End Sub
+
+    <Fact>
+    Public Sub FilesAreEncryptedAndDecryptedOverLongerFiles()
+        Dim c As New Hotlinks.Crypto
+        Assert.Equal("secret1", UninstallPasswordTests.RoundTripOverLongerFiles(AddressOf c.EncryptFile, AddressOf c.DecryptFile))
+    End Sub
 End Class

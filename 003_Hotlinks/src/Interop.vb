@@ -128,7 +128,7 @@ Public Class Crypto
 
         'Now create our reader and writers
         Dim r As New BinaryReader(File.OpenRead(PlainFilePath))
-        Dim fOut As FileStream = File.OpenWrite(EncryptedFilePath)
+        Dim fOut As FileStream = File.Create(EncryptedFilePath)
         Dim cs As New CryptoStream(fOut, Encryptor, CryptoStreamMode.Write)
 
         ' Ready to go! Start reading/writing
@@ -141,7 +141,7 @@ Public Class Crypto
             End While
 
             'Reached the end
-        Catch
+        Catch ex As EndOfStreamException
             cs.FlushFinalBlock()
             cs.Flush()
         End Try
@@ -166,7 +166,7 @@ Public Class Crypto
          Decryptor, _
          CryptoStreamMode.Read _
         ))
-        Dim w As New BinaryWriter(File.OpenWrite(DecryptedFilePath))
+        Dim w As New BinaryWriter(File.Create(DecryptedFilePath))
 
         ' Ready to start
         Try
@@ -175,7 +175,7 @@ Public Class Crypto
                 w.Write(CByte(val))
             End While
 
-        Catch
+        Catch ex As EndOfStreamException
             w.Flush()
         End Try
 
