@@ -47,10 +47,11 @@ Public MustInherit Class MenuManagementHost
         Registry.CurrentUser.CreateSubKey(TrialValues(1)(0)).SetValue(TrialValues(1)(1), Crypto.EncryptString(Now.AddDays(LastRunDays).ToString))
     End Sub
 
-    ''' <summary>A host window, shown, with the 001 plug-in loaded and the stand-in's users database open.</summary>
-    Protected Function StartHost() As ActApplication
+    ''' <summary>A host window, shown, with the 001 plug-in loaded and the stand-in's users database open; ViewShown runs before the plug-in on each view shown.</summary>
+    Protected Function StartHost(Optional ByVal ViewShown As EventHandler = Nothing) As ActApplication
         Dim App As New ActApplication
         Hosts.Add(App)
+        If ViewShown IsNot Nothing Then AddHandler App.CurrentViewChanged, ViewShown
         App.OpenDatabase(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Users.txt"))
         App.LoadPlugin(New Fenmelix.MenuManagement.Plugin)
         App.Show()

@@ -65,6 +65,47 @@ Public Class MenuManagementTests
     End Sub
 
     <Fact>
+    Public Sub SchemeIsSavedOnlyUnderANameOfItsOwn()
+        Dim App As ActApplication = StartHost()
+        OpenMain(App, CreateScheme(New Dialogs, "Sales", "File", "Close", "Calendar", "Print Calendar"))
+        Dim Script As New Dialogs
+        Dim sChosen As String = Nothing, sSchemes As String() = Nothing
+        OpenMain(App, Script.Window(MenuThen(0, 0, "btnOK")).Window(Sub(f)
+                                                             Dim cboSchemes As ComboBox = Dialogs.Find(Of ComboBox)(f, "cboSchemes")
+                                                             cboSchemes.SelectedIndex = cboSchemes.Items.Count - 1
+                                                             SetCheck(f, "lstCategories", "Edit", "lstCommands", "Cut", False)
+                                                             cboSchemes.SelectedItem = "Sales"
+                                                             sChosen = cboSchemes.Text
+                                                             Dialogs.Find(Of TextBox)(f, "txtName").Text = "Sales"
+                                                             Click(f, "btnSave")
+                                                             sSchemes = cboSchemes.Items.Cast(Of String).ToArray
+                                                             Click(f, "btnOK")
+                                                         End Sub).Message(DialogResult.Yes).Message.Message.Message(DialogResult.No))
+        Assert.Equal({"Do you want to save the changes you made to this scheme?", "Please give a name to your new scheme.",
+                      "A scheme with this name already exists. Please give another name.", "Do you want to save the changes you made to the current scheme?"}, Script.Messages)
+        Assert.Equal("Create new scheme", sChosen)
+        Assert.Equal({"Sales", "Create new scheme"}, sSchemes)
+    End Sub
+
+    <Fact>
+    Public Sub EditsInAnEarlierCategoryAreOfferedForSaving()
+        WriteDataFile("Schemes.dat", "Sales|mnuFile/close" & cSeparator)
+        Dim Script As New Dialogs
+        OpenMain(StartHost(), Script.Window(MenuThen(0, 0, "btnOK")).Window(Sub(f)
+                                                                    Dialogs.Find(Of ComboBox)(f, "cboSchemes").SelectedItem = "Sales"
+                                                                    SetCheck(f, "lstCategories", "Edit", "lstCommands", "Cut", False)
+                                                                    SetCheck(f, "lstRightClickCategories", "Calendar", "lstRightClickCommands", "Print Calendar", False)
+                                                                    Dialogs.Find(Of ListBox)(f, "lstCategories").SelectedItem = "File"
+                                                                    Dialogs.Find(Of ListBox)(f, "lstRightClickCategories").SelectedItem = "Task List"
+                                                                    Click(f, "btnOK")
+                                                                End Sub).Message(DialogResult.Yes))
+        Assert.Equal({"Do you want to save the changes you made to the current scheme?"}, Script.Messages)
+        Dim sScheme As String = ReadDataFile("Schemes.dat")(1)
+        Assert.Contains("mnuEdit/cut", sScheme)
+        Assert.Contains("Calendar:Print Calendar", sScheme)
+    End Sub
+
+    <Fact>
     Public Sub UsersSchemeIsSavedAndReadBack()
         WriteDataFile("Schemes.dat", "Sales|mnuContacts/insertnote" & cSeparator)
         Dim App As ActApplication = StartHost()

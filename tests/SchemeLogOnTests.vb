@@ -67,6 +67,22 @@ Public Class SchemeLogOnTests
         Assert.False(Shown(App, "NavigationBarPanel", "LayoutDropdown"))
     End Sub
 
+    <Fact>
+    Public Sub PartsMissingFromTheViewShownAreSkipped()
+        SetTrial(-1, -1)
+        WriteDataFile("Schemes.dat", "Sales|" & cSeparator & "Contacts Layout:Company Link Button|Contacts Layout:View Groups/Companies Button|" &
+                      "Contacts Documents:Add Document|Groups Documents:Add Document")
+        Dim App As ActApplication = StartHost(Sub(s, e)
+                                                  For Each c As Control In Part(App, "ViewHost").Controls.Find("TopPanel", True).Concat(Part(App, "ViewHost").Controls.Find("DocumentsTab", True)).ToArray
+                                                      c.Dispose()
+                                                  Next
+                                              End Sub)
+        Call New Dialogs().Run(Sub() App.LogOn("chris"))
+        Assert.False(Shown(App, "TopViewBar", "ViewGroupsCompaniesButton"))
+        App.ShowView("Act.UI.IGroupDetailView")
+        Assert.Empty(App.Controls.Find("DocumentsTab", True))
+    End Sub
+
     <Theory>
     <InlineData(-30, -1, "The 21-day trial period has expired. Please register the program (Help > About...).")>
     <InlineData(-5, 2, "The computer clock was set back.")>

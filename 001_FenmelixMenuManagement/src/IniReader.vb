@@ -41,9 +41,8 @@ Public Class IniReader
     End Function
 
     Public Sub Close(ByVal bSave As Boolean)
-        Update()
-        m_sIniFile = ""
         If bSave Then Update()
+        m_sIniFile = ""
     End Sub
 
     Public Function GetKeyValue(ByVal sSection As String, ByVal sKey As String, Optional ByVal sDefault As String = "") As String
@@ -96,10 +95,10 @@ Public Class IniReader
         sList = ""
 
         For Each xNode In m_xIniDoc.DocumentElement.ChildNodes()
-            ' Duplicates are detected by searching a running concatenation of the names already
-            ' seen.
-            If sList.IndexOf(xNode.Name) = -1 Then
-                sList &= xNode.Name
+            ' Duplicates are detected by searching a running list of the names already seen, each
+            ' closed by "|", which no element name contains.
+            If ("|" & sList).IndexOf("|" & xNode.Name & "|") = -1 Then
+                sList &= xNode.Name & "|"
                 ' The array always keeps one spare empty slot at the end, which is trimmed before
                 ' returning. For example, two sections give bound 2, trimmed to 1. An empty root
                 ' returns Nothing.
@@ -145,7 +144,8 @@ Public Class IniReader
         xNodeList = m_xIniDoc.SelectNodes("/Settings/" & sSection)
 
         If Not xNodeList Is Nothing Then
-            For Each xNode In xNodeList
+            ' The matches are copied first, as removing a node would cut the lazy list short.
+            For Each xNode In xNodeList.Cast(Of XmlNode).ToList
                 m_xIniDoc.DocumentElement.RemoveChild(xNode)
             Next
         End If

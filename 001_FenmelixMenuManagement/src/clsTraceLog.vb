@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Writes a timestamped diagnostic log. Only the constructor that takes TracingOn opens the file,
-''' and it always turns tracing on, whatever value is passed.
+''' and only when TracingOn is True.
 ''' </summary>
 Public Class clsTraceLog
 
@@ -35,8 +35,8 @@ Public Class clsTraceLog
         _AppName = Appname
         _Version = Version
 
-        _TracingOn = True
-        InitializeLogFile()
+        _TracingOn = TracingOn
+        If TracingOn Then InitializeLogFile()
 
     End Sub
 
@@ -107,13 +107,13 @@ Public Class clsTraceLog
 
             Dim RegKey As Microsoft.Win32.RegistryKey
 
-            ' CreateSubKey opens the key and creates it if it is absent. The machine value comes
-            ' first and the user value is appended, so the two are joined when both exist.
-            RegKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\ACT\" & KeyName)
-            RetVal = RegKey.GetValue(ValueName)
+            ' OpenSubKey only reads, and gives Nothing when the key is absent. The machine value
+            ' comes first; the user value is taken only when the machine has none.
+            RegKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\ACT\" & KeyName)
+            If RegKey IsNot Nothing Then RetVal = RegKey.GetValue(ValueName) : RegKey.Close()
 
-            RegKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\ACT\" & KeyName)
-            RetVal &= RegKey.GetValue(ValueName)
+            RegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\ACT\" & KeyName)
+            If RegKey IsNot Nothing Then RetVal = If(RetVal, RegKey.GetValue(ValueName)) : RegKey.Close()
 
         Catch ex As Exception
         End Try

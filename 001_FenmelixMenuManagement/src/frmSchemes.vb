@@ -69,6 +69,8 @@ Public Class frmSchemes
                     txtName.Focus()
                     ' The dialog stays open until a name is given or the user answers No.
                     Exit Sub
+                ElseIf Not NameIsValid() Then
+                    Exit Sub
                 Else
                     SaveChanges(txtName.Text)
                     btnSave.Enabled = False
@@ -468,14 +470,19 @@ Public Class frmSchemes
         ' Before the list is rebuilt for the new category, the current check states are folded
         ' into sItemsToUncheck. Otherwise edits made in the old category would be lost. Tokens for
         ' categories not shown are left untouched.
-        isDirty = CheckForChangesInDisplayed()
-        If isDirty Then ModifyItemsToUncheck()
+        If CheckForChangesInDisplayed() Then
+            ModifyItemsToUncheck()
+            ' The folded edits are not saved yet, so the scheme stays changed.
+            isDirty = True
+        End If
         Populate_lstCommands(lstCategories.SelectedItem.ToString)
     End Sub
 
     Private Sub lstRightClickCategories_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstRightClickCategories.SelectedIndexChanged
-        isRightClickDirty = CheckForRightClickChangesInDisplayed()
-        If isRightClickDirty Then ModifyRightClickItemsToUncheck()
+        If CheckForRightClickChangesInDisplayed() Then
+            ModifyRightClickItemsToUncheck()
+            isRightClickDirty = True
+        End If
         Populate_lstRightClickCommands(lstRightClickCategories.SelectedItem.ToString)
     End Sub
 
@@ -487,6 +494,13 @@ Public Class frmSchemes
         If CheckForChanges() Then
             Dim dlgResult As DialogResult = MessageBox.Show("Do you want to save the changes you made to this scheme?", cAppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If dlgResult = DialogResult.Yes Then
+                If Not NameIsValid() Then
+                    ' The scheme being edited stays chosen until it has a name of its own.
+                    bSkip = True
+                    cboSchemes.SelectedItem = If(sCurrentScheme = "", cNewItem, sCurrentScheme)
+                    bSkip = False
+                    Exit Sub
+                End If
                 bSkip = True
                 ' cboSchemes.Text is already the newly chosen entry at this point. sCurrentScheme
                 ' and txtName still refer to the old scheme, so the old scheme is saved, and the
@@ -529,6 +543,7 @@ Public Class frmSchemes
         btnSave.Enabled = False
 
         isDirty = False
+        isRightClickDirty = False
 
     End Sub
 
@@ -636,6 +651,8 @@ Public Class frmSchemes
             txtName.Text = ""
             txtName.Focus()
             Exit Sub
+        ElseIf Not NameIsValid() Then
+            Exit Sub
         Else
             SaveChanges(txtName.Text)
             sCurrentScheme = txtName.Text
@@ -643,6 +660,24 @@ Public Class frmSchemes
             btnDelete.Enabled = True
         End If
     End Sub
+
+    ''' <summary>
+    ''' True when txtName gives the scheme being edited a name of its own. Otherwise says why and
+    ''' puts the focus on txtName: the name is empty or the placeholder, or it belongs to another
+    ''' scheme, which saving would replace.
+    ''' </summary>
+    Private Function NameIsValid() As Boolean
+        If txtName.Text = "" OrElse txtName.Text = cTypeAName Then
+            MessageBox.Show("Please give a name to your new scheme.", cAppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            txtName.Text = ""
+        ElseIf txtName.Text <> sCurrentScheme AndAlso Schemes.ContainsKey(txtName.Text) Then
+            MessageBox.Show("A scheme with this name already exists. Please give another name.", cAppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+            Return True
+        End If
+        txtName.Focus()
+        Return False
+    End Function
 
     Private Sub SaveChanges(ByVal newCboValue As String)
         ' Fold the visible check states into the token strings first. Otherwise changes in the
@@ -722,6 +757,8 @@ Public Class frmSchemes
                 ' that the deletion cannot be reversed.
                 Schemes.Remove(sCurrentScheme)
                 WriteDataFile()
+                isDirty = False
+                isRightClickDirty = False
                 Populate_cboSchemes(Nothing)
                 txtName.Text = ""
                 lstCategories.Enabled = False
@@ -734,6 +771,7 @@ Public Class frmSchemes
                 btnCancel.Enabled = False
                 bSchemesDeleted = True
             Catch ex As Exception
+                MessageBox.Show(ex.Message, cAppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub

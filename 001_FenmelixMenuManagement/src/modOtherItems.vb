@@ -212,7 +212,8 @@ Module modOtherItems
 
     ''' <summary>
     ''' Hides Name in the top panel menu. The two extra buttons are checked outside the TopPanel
-    ''' test, so they are hidden even when the top panel wrapper is Nothing.
+    ''' test, so the groups/companies button is hidden even when the top panel wrapper is Nothing;
+    ''' the company link button is found through the top panel, so it then stays.
     ''' </summary>
     Private Sub HideContactTopPanelMenu(ByVal Name As String)
         Dim TopPanel As clsContactTopPanel
@@ -248,14 +249,14 @@ Module modOtherItems
 
     ''' <summary>
     ''' Hides the button the top panel places next to the company name field. The button is
-    ''' found through the field descriptor for TBL_CONTACT.COMPANYNAME, and if none is found
-    ''' nothing changes.
+    ''' found through the field descriptor for TBL_CONTACT.COMPANYNAME, and if none is found, or
+    ''' there is no top panel, nothing changes.
     ''' </summary>
     Private Sub HideCompanyLinkButton()
         Dim b As Button
         If GetView(cv) Then
             Dim myfield As Global.Act.Framework.Contacts.ContactFieldDescriptor = ACTAPP.ActFramework.Contacts.GetContactFieldDescriptor("TBL_CONTACT.COMPANYNAME")
-            b = cv.TopPanel.GetButtonNextToField(myfield)
+            If cv.TopPanel IsNot Nothing Then b = cv.TopPanel.GetButtonNextToField(myfield)
             If b IsNot Nothing Then
                 DirectCast(b, Control).Visible = False
             End If
@@ -452,11 +453,11 @@ Module modOtherItems
         Dim Documents As clsContactDocumentsTab
         If GetView(cv) Then
             Documents = cv.DocumentsTab
-            Documents.HideMenuItem(Name)
-            If Name = "Customize Columns".ToLower Then
-                Documents.HideMenuItem("Customise Columns")
-            End If
             If Documents IsNot Nothing Then
+                Documents.HideMenuItem(Name)
+                If Name = "Customize Columns".ToLower Then
+                    Documents.HideMenuItem("Customise Columns")
+                End If
                 Select Case Name.ToLower
                     Case "Add Document".ToLower
                         Documents.AddFileButton.Visible = False
@@ -615,11 +616,11 @@ Module modOtherItems
         Dim Documents As clsGroupsDocumentsTab
         If GetView(gv) Then
             Documents = gv.DocumentsTab
-            Documents.HideMenuItem(Name)
-            If Name = "Customize Columns".ToLower Then
-                Documents.HideMenuItem("Customise Columns")
-            End If
             If Documents IsNot Nothing Then
+                Documents.HideMenuItem(Name)
+                If Name = "Customize Columns".ToLower Then
+                    Documents.HideMenuItem("Customise Columns")
+                End If
                 Select Case Name.ToLower
                     Case "Add Document".ToLower
                         Documents.AddFileButton.Visible = False
@@ -1023,6 +1024,9 @@ Module modOtherItems
                 NavBarPanel.LayoutDropdown.Visible = False
             End If
         Else
+            ' The navigation bar belongs to the host window, so the contact view wrapper reaches it
+            ' from any view; GetView would build the wrapper of the view shown instead.
+            If cv Is Nothing Then cv = New clsContactView(ACTAPP)
             If GetView(cv) Then
                 NavBar = cv.NavBar
                 If NavBar IsNot Nothing Then
