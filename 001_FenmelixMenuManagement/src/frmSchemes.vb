@@ -63,13 +63,8 @@ Public Class frmSchemes
         If CheckForChanges() Then
             Dim dlgResult As DialogResult = MessageBox.Show("Do you want to save the changes you made to the current scheme?", cAppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If dlgResult = DialogResult.Yes Then
-                If txtName.Text = "" OrElse txtName.Text = cTypeAName Then
-                    MessageBox.Show("Please give a name to your new scheme.", cAppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    txtName.Text = ""
-                    txtName.Focus()
+                If Not NameIsValid() Then
                     ' The dialog stays open until a name is given or the user answers No.
-                    Exit Sub
-                ElseIf Not NameIsValid() Then
                     Exit Sub
                 Else
                     SaveChanges(txtName.Text)
@@ -646,12 +641,7 @@ Public Class frmSchemes
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        If txtName.Text = "" OrElse txtName.Text = cTypeAName Then
-            MessageBox.Show("Please give a name to your new scheme.", cAppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            txtName.Text = ""
-            txtName.Focus()
-            Exit Sub
-        ElseIf Not NameIsValid() Then
+        If Not NameIsValid() Then
             Exit Sub
         Else
             SaveChanges(txtName.Text)
