@@ -20,7 +20,7 @@ Public Class ConfirmPassword
         Me.Close()
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ConfirmPassword_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Key = Registry.CurrentUser.CreateSubKey("Software\ACT")
     End Sub
 
@@ -48,8 +48,6 @@ Public Class ConfirmPassword
     Private Function ACTisOpen() As Boolean
         Dim prs() As Process = Process.GetProcesses
         Dim p As Process   'current process being checked 
-        Dim TestName As String   'process name being searched for 
-        TestName = ""
 
         For Each p In prs
             If p.ProcessName.ToLower = "act7" Then Return True

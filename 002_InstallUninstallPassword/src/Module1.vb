@@ -7,8 +7,8 @@ Module Module1
         Key = Registry.CurrentUser.CreateSubKey("Software\ACT")
         oldPassword = Crypto.DecryptString(CStr(Key.GetValue("InsP", "")))
         Key.Close()
-        Dim Uninstall As New ConfirmPassword
-        Uninstall.ShowDialog()
+        Dim PasswordForm As New ConfirmPassword
+        PasswordForm.ShowDialog()
     End Sub
     Sub Uninstall()
         Try
