@@ -42,11 +42,11 @@ Public Class Plugin
     Public Sub Test(sender As Object, e As EventArgs)
         'Shows what could be done with toolbars. These would be dynamic not hidden
         If ACTAPP.CurrentViewName = "Act.UI.IContactDetailView" Then
-            Dim bBarTXX As Bar
-            bBarTXX = GetToolbar("Contact")
+            Dim bBar As Bar
+            bBar = GetToolbar("Contact")
             Dim ix As Integer
             For ix = 0 To 4
-                bBarTXX.Items(ix).Visible = True
+                bBar.Items(ix).Visible = True
             Next ix
         End If
     End Sub
@@ -61,9 +61,7 @@ Public Class Plugin
                     For cs = 0 To ds.Controls.Count - 1
                         If TypeOf (ds.Controls(cs)) Is DevComponents.DotNetBar.Bar Then
                             If ds.Controls(cs).Name = TypeOfView & " Detail Toolbar" Then
-                                Dim bBarTX As DevComponents.DotNetBar.Bar
-                                bBarTX = ds.Controls.Item(cs)
-                                Return bBarTX
+                                Return ds.Controls.Item(cs)
                             End If
                         End If
                     Next cs
@@ -136,7 +134,7 @@ Public Class Crypto
             While (True)
 
                 Dim val As Byte = r.ReadByte()
-                cs.WriteByte(CByte(val))
+                cs.WriteByte(val)
 
             End While
 
@@ -172,7 +170,7 @@ Public Class Crypto
         Try
             While (True)
                 Dim val As Byte = r.ReadByte()
-                w.Write(CByte(val))
+                w.Write(val)
             End While
 
         Catch ex As EndOfStreamException
