@@ -7,7 +7,7 @@ Public Class frmMain
 
     ''' <summary>
     ''' Index of the Scheme column (ID=0, User=1, Scheme=2); the combo overlays this column, and
-    ''' SaveData reads SubItems(2) directly, so both must change together.
+    ''' SaveData reads the scheme from it.
     ''' </summary>
     Public cColumnWithCombo As Integer = 2
     Dim lvItem As ListViewItem
@@ -28,7 +28,7 @@ Public Class frmMain
         Populate_lvwUsers()
         Populate_cboFloating()
 
-        If sPassword = "" OrElse IsNothing(sPassword) Then sPassword = ("Password")
+        If sPassword = "" OrElse IsNothing(sPassword) Then sPassword = "Password"
 
         Key = Registry.CurrentUser.CreateSubKey(cAppKey & "\Application")
 
@@ -243,10 +243,10 @@ Public Class frmMain
         ' without a scheme.
         For iIndex = 0 To lvwUsers.Items.Count - 1
             If sUsersDataString Is Nothing Then
-                sUsersDataString = lvwUsers.Items(iIndex).SubItems(0).Text & "|" & lvwUsers.Items(iIndex).SubItems(2).Text
+                sUsersDataString = lvwUsers.Items(iIndex).SubItems(0).Text & "|" & lvwUsers.Items(iIndex).SubItems(cColumnWithCombo).Text
             Else
                 sUsersDataString = sUsersDataString & Chr(1) & _
-                  lvwUsers.Items(iIndex).SubItems(0).Text & "|" & lvwUsers.Items(iIndex).SubItems(2).Text
+                  lvwUsers.Items(iIndex).SubItems(0).Text & "|" & lvwUsers.Items(iIndex).SubItems(cColumnWithCombo).Text
             End If
         Next iIndex
 
