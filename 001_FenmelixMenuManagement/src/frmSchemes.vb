@@ -19,13 +19,13 @@ Public Class frmSchemes
     Dim isDirty As Boolean = False
     Dim isRightClickDirty As Boolean = False
     Dim bSkip As Boolean = False
-    Dim bSkipIt As Boolean = False
+    Dim bSkipNameClick As Boolean = False
     Dim bLoading As Boolean = False
     Dim ItemMenu As clsMenuItem
     Dim RightClickItemMenu As clsRightClickMenuItem
     Dim cNewItem As String = "Create new scheme"
     Dim cTypeAName As String = "<Type a name>"
-    Dim cHasSavedChanges As Boolean = False
+    Dim bHasSavedChanges As Boolean = False
     Public bSchemesDeleted As Boolean = False
 
 #Region " Windows Form Designer generated code "
@@ -82,9 +82,9 @@ Public Class frmSchemes
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        ' cHasSavedChanges only covers saves made since the dialog opened. A deletion has already
+        ' bHasSavedChanges only covers saves made since the dialog opened. A deletion has already
         ' been written to the file and cannot be undone by Cancel.
-        If cHasSavedChanges Then
+        If bHasSavedChanges Then
             ' No is the default answer. Answering No keeps the saved changes by writing the file
             ' and returning OK.
             Dim dlgResult As DialogResult = MessageBox.Show("Do you want to cancel all changes made?", cAppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
@@ -102,7 +102,6 @@ Public Class frmSchemes
 
     Private Sub Populate_cboSchemes(ByVal value As String)
         Dim i As Integer
-        Dim iMax1 As Integer
         Dim dEntry As DictionaryEntry
 
         Try
@@ -132,8 +131,7 @@ Public Class frmSchemes
 
         cboSchemes.SelectedIndex = -1
         If Not value Is Nothing Then
-            iMax1 = cboSchemes.Items.Count - 1
-            For i = 0 To iMax1
+            For i = 0 To cboSchemes.Items.Count - 1
                 If cboSchemes.Items(i).ToString = value Then
                     cboSchemes.SelectedIndex = i
                     If Not cboSchemes.Text = cNewItem Then
@@ -515,10 +513,9 @@ Public Class frmSchemes
             ' shows as checked.
             sCurrentScheme = ""
             btnDelete.Enabled = False
-            ' bSkipIt is the flag that txtName_Click checks.
-            bSkipIt = True
+            bSkipNameClick = True
             txtName.Text = cTypeAName
-            bSkipIt = False
+            bSkipNameClick = False
             sItemsToUncheck = ""
             sRightClickItemsToUncheck = ""
         End If
@@ -624,7 +621,7 @@ Public Class frmSchemes
 
     Private Sub txtName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtName.Click
         If bLoading Then Exit Sub
-        If bSkipIt Then Exit Sub
+        If bSkipNameClick Then Exit Sub
 
         ' The placeholder is cleared on the first click so that it never becomes a scheme name.
         If txtName.Text = cTypeAName Then
@@ -687,7 +684,7 @@ Public Class frmSchemes
         ' then adding under this key both saves and renames. Example value: "|A||B|" & "|" &
         ' separator & "|C|".
         Schemes.Add(txtName.Text, sItemsToUncheck & "|" & cSepBetweenItemsRightClickItems & sRightClickItemsToUncheck)
-        cHasSavedChanges = True
+        bHasSavedChanges = True
 
         bSkip = True
         ' bSkip stops the repopulation from re-entering cboSchemes_SelectedIndexChanged when it
