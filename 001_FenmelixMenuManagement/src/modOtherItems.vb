@@ -242,7 +242,7 @@ Module modOtherItems
         If GetView(cv) Then
             TopViewBar = cv.TopViewBar
             If TopViewBar IsNot Nothing Then
-                DirectCast(TopViewBar.ViewGroupsCompaniesButton, Control).Visible = False
+                TopViewBar.ViewGroupsCompaniesButton.Visible = False
             End If
         End If
     End Sub
@@ -258,7 +258,7 @@ Module modOtherItems
             Dim myfield As Global.Act.Framework.Contacts.ContactFieldDescriptor = ACTAPP.ActFramework.Contacts.GetContactFieldDescriptor("TBL_CONTACT.COMPANYNAME")
             If cv.TopPanel IsNot Nothing Then b = cv.TopPanel.GetButtonNextToField(myfield)
             If b IsNot Nothing Then
-                DirectCast(b, Control).Visible = False
+                b.Visible = False
             End If
         End If
     End Sub
@@ -1163,7 +1163,7 @@ Module modOtherItems
     ''' Nothing does nothing.
     ''' </summary>
     Public Sub DisableMIOptionsButton(ByVal Button As Object, ByVal Text As String)
-        Dim hr As Boolean = False
+        Dim bAnyVisible As Boolean = False
         If Button IsNot Nothing Then
             'Hide the named dropdown item, then hide the button itself when none of its items stays visible.
             Try
@@ -1174,11 +1174,11 @@ Module modOtherItems
             End Try
             For i As Integer = 0 To Button.SubItems.Count - 1
                 If Button.SubItems(i).Visible = True Then
-                    hr = True
+                    bAnyVisible = True
                     Exit For
                 End If
             Next
-            Button.Visible = hr
+            Button.Visible = bAnyVisible
         End If
     End Sub
 
