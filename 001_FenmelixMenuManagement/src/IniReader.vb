@@ -8,7 +8,7 @@ Imports System.Xml
 Public Class IniReader
 
     Private m_sIniFile As String
-    Private m_bLoaded As String
+    Private m_bLoaded As Boolean
     Private m_xIniDoc As XmlDocument
 
     Public Sub New(ByVal sFile As String)
@@ -29,7 +29,7 @@ Public Class IniReader
     End Sub
 
     Public Function isLoaded() As Boolean
-        Return CBool(m_bLoaded)
+        Return m_bLoaded
     End Function
 
     Public Function GetLocation() As String
